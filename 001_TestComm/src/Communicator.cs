@@ -120,6 +120,29 @@ namespace TestComm
             return true;
         } // SetTargetName
 
+        // Send data procedure...
+        public bool SendData ( string DataString )
+        {
+            if ( !( this.bActive & this.bTarget ) ) return false;
+
+            // Serialize the string...
+            BinaryFormatter formatter = new BinaryFormatter();
+            System.IO.MemoryStream stream = new System.IO.MemoryStream();
+            formatter.Serialize( stream, DataString );
+            byte[] data_bytes = stream.ToArray();
+
+            // Copy it to unmanaged memory and point a COPYDATASTRUCT at it...
+            COPYDATASTRUCT cds = default( COPYDATASTRUCT );
+            cds.cbData = data_bytes.Length;
+            cds.lpData = Marshal.AllocHGlobal( data_bytes.Length );
+            Marshal.Copy( data_bytes, 0, cds.lpData, data_bytes.Length );
+
+            // Send it, then free the memory...
+            SendMessage( m_hTargetWnd, WM_COPYDATA, 0, ref cds );
+            Marshal.FreeHGlobal( cds.lpData );
+            return true;
+        } // SendData
+
         // Send command procedure...
         public bool SendCommand ( int CommandCode )
         {
