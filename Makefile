@@ -1,8 +1,12 @@
 APP := 002_TestCommTest/src/bin/Debug/net48/TestCommTest.exe
+USER32 := $(CURDIR)/stubs/user32/libuser32.so
 
-test:
+test: $(USER32)
 	dotnet build TestComm.slnx
-	xvfb-run -a dotnet test TestComm.slnx --no-build
+	xvfb-run -a -s -noreset dotnet test TestComm.slnx --no-build -e LD_PRELOAD=$(USER32)
 
-run:
-	mono $(APP)
+run: $(USER32)
+	LD_PRELOAD=$(USER32) mono $(APP)
+
+$(USER32): stubs/user32/user32.c
+	gcc -shared -fPIC -O2 -Wl,-soname,libuser32.so -o $@ $< -lX11
