@@ -40,6 +40,10 @@ namespace TestComm
             System.IntPtr wParam,
             System.IntPtr lParam
         );
+        [ DllImport( "user32.dll", EntryPoint = "DestroyWindow", CharSet = CharSet.Auto, SetLastError = true ) ]
+        private static extern bool DestroyWindow (
+            System.IntPtr hWnd
+        );
         private struct COPYDATASTRUCT
         {
             public System.IntPtr dwData;
@@ -154,7 +158,9 @@ namespace TestComm
         public void Shutdown ()
         {
             if ( ! this.bActive ) return;
-            this.DestroyHandle();
+            System.IntPtr hWnd = this.Handle;
+            this.ReleaseHandle();
+            DestroyWindow( hWnd );
         }
 
         // Events...

@@ -30,6 +30,11 @@ public class CommunicatorTests
         Assert.True( PumpUntil( () => command == 42 ) );
         Assert.True( a.SendData( "Grüße, B" ) );
         Assert.True( PumpUntil( () => data == "Grüße, B" ) );
+
+        // Once shut down, B can no longer be targeted; shutting down again does no harm...
+        b.Shutdown();
+        Assert.False( a.SetTargetName( "B" ) );
+        b.Shutdown();
     }
 
     [ Fact ]

@@ -51,4 +51,19 @@ Public Class Form1Tests
         Assert.Equal("Command received: 5", StatusAfterPumping(f, "Command received: 5"))
     End Sub
 
+    <Fact>
+    Public Sub StopsStartsAgainAndCloses()
+        Dim f As New TestCommTest.Form1
+        f.Show()
+        f.Controls("tbSourceName").Text = "VbStop"
+        Click(f, "btnStartStop")
+        Click(f, "btnStartStop")
+        Assert.Equal("Stopped.", f.Controls("lblStatus").Text)
+        Assert.Equal("Start", f.Controls("btnStartStop").Text)
+        Click(f, "btnStartStop")
+        Assert.Equal("Started.", f.Controls("lblStatus").Text)
+        f.Close()
+        Assert.True(f.IsDisposed)
+    End Sub
+
 End Class

@@ -1,7 +1,7 @@
 /*
  * Stand-in for Windows' user32.dll, for running TestComm under Mono on X11. Not Windows' code.
- * It holds only what Communicator calls: FindWindow, PostMessage and SendMessage (WM_COPYDATA).
- * Windows are looked up on the X display; a message is posted to another
+ * It holds only what Communicator calls: FindWindow, PostMessage, SendMessage (WM_COPYDATA) and
+ * DestroyWindow. Windows are looked up on the X display; a message is posted to another
  * process's Communicator as the ClientMessage that Mono's message loop takes as a posted message.
  * WM_COPYDATA's struct and bytes are copied into a file in /dev/shm that every process loading
  * this library maps at one fixed address, below 2 GiB as the 32-bit message data needs, so the
@@ -118,4 +118,20 @@ int SendMessage(void *hWnd, int Msg, int wParam, const COPYDATASTRUCT *lParam)
     memcpy(copy->lpData, lParam->lpData, lParam->cbData);
     PostMessage(hWnd, Msg, wParam, (intptr_t)copy);
     return 0;
+}
+
+/* Destroys the top-level window that holds hWnd: its parent, when that is not the root. */
+int DestroyWindow(void *hWnd)
+{
+    Display *d = open_display();
+    Window root, parent, *kids = NULL;
+    unsigned int nkids;
+
+    if (!d || !hWnd || !XQueryTree(d, (Window)hWnd, &root, &parent, &kids, &nkids))
+        return 0;
+    if (kids)
+        XFree(kids);
+    XDestroyWindow(d, parent != root ? parent : (Window)hWnd);
+    XFlush(d);
+    return 1;
 }
