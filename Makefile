@@ -1,7 +1,10 @@
+.PHONY: test run
+
 APP := 002_TestCommTest/src/bin/Debug/net48/TestCommTest.exe
 USER32 := $(CURDIR)/stubs/user32/libuser32.so
 
 test: $(USER32)
+# -noreset: Xvfb resets when its last client leaves, and a test host connecting then fails.
 	dotnet build TestComm.slnx
 	xvfb-run -a -s -noreset dotnet test TestComm.slnx --no-build -e LD_PRELOAD=$(USER32)
 
