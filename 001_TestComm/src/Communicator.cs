@@ -161,6 +161,7 @@ namespace TestComm
             System.IntPtr hWnd = this.Handle;
             this.ReleaseHandle();
             DestroyWindow( hWnd );
+            this.bActive = false;
         }
 
         // Events...
