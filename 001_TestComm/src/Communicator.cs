@@ -103,11 +103,9 @@ namespace TestComm
             {
                 nWnd = FindWindow( null, Name );
             }
-            catch (Exception ProjectError)
+            catch ( Exception )
             {
-                ProjectData.SetProjectError(ProjectError);
                 nWnd = System.IntPtr.Zero;
-                ProjectData.ClearProjectError();
             }
 
             // If it wasn't found then return false with no change to the communicator...
