@@ -148,7 +148,7 @@ namespace TestComm
         public bool SendCommand ( int CommandCode )
         {
             if ( !( this.bActive & this.bTarget ) ) return false;
-            return PostMessage( m_hTargetWnd, (uint)WM_USER, new System.IntPtr( (int)0 ), new System.IntPtr( CommandCode ) );
+            return PostMessage( m_hTargetWnd, (uint)WM_USER, System.IntPtr.Zero, new System.IntPtr( CommandCode ) );
         }
 
         // Shutdown Procedure...
