@@ -124,7 +124,7 @@ namespace TestComm
         // Send data procedure...
         public bool SendData ( string DataString )
         {
-            if ( !( this.bActive & this.bTarget ) ) return false;
+            if ( !( this.bActive && this.bTarget ) ) return false;
 
             // Serialize the string...
             BinaryFormatter formatter = new BinaryFormatter();
@@ -147,7 +147,7 @@ namespace TestComm
         // Send command procedure...
         public bool SendCommand ( int CommandCode )
         {
-            if ( !( this.bActive & this.bTarget ) ) return false;
+            if ( !( this.bActive && this.bTarget ) ) return false;
             return PostMessage( m_hTargetWnd, (uint)WM_USER, System.IntPtr.Zero, new System.IntPtr( CommandCode ) );
         }
 
