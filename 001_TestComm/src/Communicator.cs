@@ -194,8 +194,6 @@ namespace TestComm
         // WndProc - Hooks into the message loop...
         protected override void WndProc ( ref Message m )
         {
-            COPYDATASTRUCT defaultCds = default( COPYDATASTRUCT );
-
             if ( m.Msg == WM_USER ) {
                 // Raise the event...
                 if ( !( CommandReceivedEvent == null ) ) {
@@ -205,14 +203,10 @@ namespace TestComm
             else if ( m.Msg == WM_COPYDATA ) {
 
                 // Uses the COPYDATASTRUCT struct to retrieve string...
-                COPYDATASTRUCT cds = default( COPYDATASTRUCT );
                 BinaryFormatter formatter = new BinaryFormatter();
                 formatter.Binder = new StringOnlyBinder();
-                object obj = m.GetLParam( ( cds.GetType() ) );
+                COPYDATASTRUCT cds = ( COPYDATASTRUCT ) ( m.GetLParam( typeof( COPYDATASTRUCT ) ) ?? default( COPYDATASTRUCT ) );
                 checked {
-                    COPYDATASTRUCT copyData;
-                    if ( obj == null ) { copyData = defaultCds; } else { copyData = ( COPYDATASTRUCT ) obj; }
-                    cds = copyData;
                     int DataSize = cds.cbData;
                     byte[] data_bytes = new byte[ DataSize + 1 ];
                     Marshal.Copy( cds.lpData, data_bytes, 0, DataSize );
