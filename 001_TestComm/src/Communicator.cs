@@ -196,7 +196,7 @@ namespace TestComm
         {
             if ( m.Msg == WM_USER ) {
                 // Raise the event...
-                if ( !( CommandReceivedEvent == null ) ) {
+                if ( CommandReceivedEvent != null ) {
                     CommandReceivedEvent( m.LParam.ToInt32() );
                 }
             }
@@ -216,7 +216,7 @@ namespace TestComm
                     string DataString = Conversions.ToString( formatter.Deserialize( stream ) );
 
                     // Raise the event...
-                    if ( !( DataReceivedEvent == null ) ) DataReceivedEvent( DataString );
+                    if ( DataReceivedEvent != null ) DataReceivedEvent( DataString );
                 }
 
             }
